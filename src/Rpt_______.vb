@@ -559,9 +559,9 @@ Public Class Rpt顧客抽出リスト
     ''' </summary>
     Private Sub Detail_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles Detail.Format
 
-        ' Each printed row gets a bookmark built from the customer code text, formatted with
-        ' "0000000000000".
-        Detail.AddBookmark("(顧客コード:" & Format(txtCD.Text, "0000000000000") & ")")
+        ' Each printed row gets a bookmark built from the customer code text, read as a number
+        ' (empty reads as 0) and formatted with "0000000000000".
+        Detail.AddBookmark("(顧客コード:" & Format(Val(txtCD.Text), "0000000000000") & ")")
 
         Dim RowColor As System.Drawing.Color
         ' i starts at 1, so the first row gets RowColor's default value, Color.Empty, which leaves

@@ -78,7 +78,7 @@ Public Class Rpt顧客抽出リストTests
         Dim strExpect = Enumerable.Range(1, 9).Select(Function(n) "Detail" & If(n Mod 2 = 0, vbTab & "Gainsboro", "") & vbTab & n).ToArray
         Assert.Equal(strExpect.Take(7), 明細(doc.Pages(0)))
         Assert.Equal(strExpect.Skip(7), 明細(doc.Pages(1)))
-        Assert.Equal(Enumerable.Range(1, 9).Select(Function(n) If(n > 7, 2, 1)), doc.Bookmarks.Select(Function(b) b.PageNumber))
+        Assert.Equal(Enumerable.Range(1, 9).Select(Function(n) If(n > 7, 2, 1) & "(顧客コード:000000000000" & n & ")"), doc.Bookmarks.Select(Function(b) b.PageNumber & b.Text))
         Assert.EndsWith("MT1003" & vbTab & "7" & vbTab & "2" & vbTab & "2" & vbTab & "/" & vbTab & "頁" & vbTab & "項目1", doc.Pages(1).Lines(0))
 
         gintIniTotalPage = 1
