@@ -614,12 +614,14 @@ Public Class Rpt顧客抽出リスト
             lblCD.Text = Replace(mudt項目情報(1).strName, "*", "").Trim
         Else
             lblCD.Visible = False
+            txtCD.Visible = False
         End If
 
         If gudt項目情報(3).blnFlag Then
             lblKANA.Text = Replace(mudt項目情報(3).strName, "*", "").Trim
         Else
             lblKANA.Visible = False
+            txtKANA.Visible = False
         End If
 
         If gudt項目情報(2).blnFlag Then
