@@ -384,13 +384,7 @@ Public Class Rpt顧客抽出リスト
         ' Row is reloaded at mintI after the scan, so every field below comes from the selected
         ' row.
         Dim Row As System.Data.DataRow
-        Dim intCol As Integer
-        Dim intCnt As Integer
         Dim j As Integer
-
-        ' intCol and intCnt are set here, but nothing below reads them.
-        intCol = gPrintDBTable.Columns.Count
-        intCnt = 0
 
         ' Scan forward from mintI to the next row whose SEL is true. If none is left, j ends at
         ' mintDitailMax and the check below ends the report. SEL must be non-null in every scanned
@@ -563,13 +557,12 @@ Public Class Rpt顧客抽出リスト
         ' (empty reads as 0) and formatted with "0000000000000".
         Detail.AddBookmark("(顧客コード:" & Format(Val(txtCD.Text), "0000000000000") & ")")
 
-        Dim RowColor As System.Drawing.Color
-        ' i starts at 1, so the first row gets RowColor's default value, Color.Empty, which leaves
-        ' no fill. Every second row is Gainsboro.
+        ' i starts at 1, so the first row gets Color.Empty, which leaves no fill. Every second row
+        ' is Gainsboro.
         If i Mod 2 = 0 Then
             Detail.BackColor = Color.Gainsboro
         Else
-            Detail.BackColor = RowColor
+            Detail.BackColor = Color.Empty
         End If
         i = i + 1
 
