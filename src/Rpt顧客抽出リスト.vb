@@ -25,7 +25,7 @@ Public Class Rpt顧客抽出リスト
     Private mintPage As Integer
     Private mbln1LinePrint As Boolean
     Sub New()
-        MyBase.new()
+        MyBase.New()
 
         InitializeReport()
         mintGyo = 0
@@ -401,7 +401,7 @@ Public Class Rpt顧客抽出リスト
         If mintI > mintDitailMax - 1 Then
             ' j equals mintDitailMax here, so every later call also lands past the end and keeps
             ' reporting EOF.
-            eArgs.EOF() = True
+            eArgs.EOF = True
             Exit Sub
         Else
             Row = gPrintDBTable.Rows(mintI)
@@ -532,7 +532,7 @@ Public Class Rpt顧客抽出リスト
         ' Move past the row just printed so the next FetchData scan starts after it. Without this
         ' the same row would be returned on every call.
         mintI = mintI + 1
-        eArgs.EOF() = False
+        eArgs.EOF = False
 
     End Sub
 #End Region
